@@ -39,7 +39,7 @@ Public Class frmMessageSent
             New cGridColDesc("msg", cGridColDesc.gridColType.gctString, 1) _
             }
 
-    Private imageMapTypeSender As New Hashtable
+    Private imageMapTypeDest As New Hashtable
     Private imageMapStatus As New Hashtable
 #End Region
 
@@ -67,10 +67,10 @@ Public Class frmMessageSent
     Protected Overrides Sub PostInitializeDialog()
         ' Keys are TypeDestEnum values because FillGrid stores the enum itself in the typeDest
         ' cell.
-        Me.imageMapTypeSender.Add(TypeDestEnum.Admin, My.Resources.admin_16)
-        Me.imageMapTypeSender.Add(TypeDestEnum.Detail, My.Resources.Detail_16)
-        Me.imageMapTypeSender.Add(TypeDestEnum.Caisse, My.Resources.Caisse_16)
-        Me.fgResult.Cols(colDef.typeDest).ImageMap = Me.imageMapTypeSender
+        Me.imageMapTypeDest.Add(TypeDestEnum.Admin, My.Resources.admin_16)
+        Me.imageMapTypeDest.Add(TypeDestEnum.Detail, My.Resources.Detail_16)
+        Me.imageMapTypeDest.Add(TypeDestEnum.Caisse, My.Resources.Caisse_16)
+        Me.fgResult.Cols(colDef.typeDest).ImageMap = Me.imageMapTypeDest
         ' Show only the icon, never the stored enum or Boolean value.
         Me.fgResult.Cols(colDef.typeDest).ImageAndText = False
         Me.fgResult.Cols(colDef.typeDest).ImageAlign = ImageAlignEnum.CenterCenter
@@ -94,8 +94,8 @@ Public Class frmMessageSent
 #Region "TERMINE"
 
     Protected Overrides Sub CloseForm()
-        Me.imageMapTypeSender.Clear()
-        Me.imageMapTypeSender = Nothing
+        Me.imageMapTypeDest.Clear()
+        Me.imageMapTypeDest = Nothing
         Me.imageMapStatus.Clear()
         Me.imageMapStatus = Nothing
         MyBase.CloseForm()
