@@ -1,5 +1,4 @@
 Imports C1.Win.C1FlexGrid
-Imports System.Data.Linq
 Imports Syvoza.slCommun
 Imports Syvoza.slBase
 Imports Syvoza.slConnect
@@ -116,9 +115,7 @@ Public Class frmMessageSent
 
         Using dcMsg
             ' récupération dans la base
-            Dim tbMsg As Table(Of Message) = dcMsg.Message
-
-            Dim qryMsg = From m As Message In tbMsg Where m.idPosteSend = slBase.defs.MyPoste.PosteId Order By m.dateMsg Descending
+            Dim qryMsg = From m As Message In dcMsg.Message Where m.idPosteSend = slBase.defs.MyPoste.PosteId Order By m.dateMsg Descending
             ' Count runs its own query; with no message the text box is cleared and the grid stays
             ' empty.
             Dim cLine As Integer = qryMsg.Count
@@ -144,8 +141,7 @@ Public Class frmMessageSent
 
                 Else
                     ' Each message not sent to the administrator costs one more lookup in Postes.
-                    Dim tbPostes As Table(Of Poste) = dcMsg.Postes
-                    Dim qryPoste = tbPostes.FirstOrDefault(Function(p) p.id = msg.idPosteDest)
+                    Dim qryPoste = dcMsg.Postes.FirstOrDefault(Function(p) p.id = msg.idPosteDest)
                     ' A destination post no longer found is shown as "?????" with the
                     ' administrator icon.
                     If (qryPoste Is Nothing) Then
